@@ -1114,17 +1114,17 @@ Module Module1
         Select Case verArbeitungsArtNr
             Case 1  'HOST - Dateien
                 Try
-                    renamefile(Params.Filepfad & "hostindex.txt", Params.Filepfad & dateiname & "_hostindex.txt")
+                    renamefile(Params.Filepfad & "Hostindex.txt", Params.Filepfad & dateiname & "_hostindex.txt")
                 Catch
                 End Try
             Case 2  'zv
                 Try
-                    renamefile(Params.Filepfad & "zvindex.txt", Params.Filepfad & dateiname & "_zvindex.txt")
+                    renamefile(Params.Filepfad & "ZVindex.txt", Params.Filepfad & dateiname & "_zvindex.txt")
                 Catch
                 End Try
             Case 3  'uvm
                 Try
-                    renamefile(Params.Filepfad & "uvmindex.txt", Params.Filepfad & dateiname & "_uvmindex.txt")
+                    renamefile(Params.Filepfad & "UVMindex.txt", Params.Filepfad & dateiname & "_uvmindex.txt")
                 Catch
                 End Try
             Case 4  'BL - Dateien
@@ -1134,7 +1134,7 @@ Module Module1
                 End Try
             Case 5  'AZV - Dateien
                 Try
-                    renamefile(Params.Filepfad & "azvindex.txt", Params.Filepfad & dateiname & "_azvindex.txt")
+                    renamefile(Params.Filepfad & "AZVindex.txt", Params.Filepfad & dateiname & "_azvindex.txt")
                 Catch
                 End Try
             Case 6 'Hostindex.ok

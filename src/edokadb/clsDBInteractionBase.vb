@@ -40,6 +40,24 @@ Public MustInherit Class clsDBInteractionBase
         Throw New NotImplementedException()
     End Function
 
+    ''' <summary>
+    ''' Column values of a selected row as the field types; DBNull gives Null.
+    ''' </summary>
+    Protected Shared Function AsSqlString(ByVal value As Object) As SqlString
+        If value Is DBNull.Value Then Return SqlString.Null
+        Return New SqlString(value.ToString())
+    End Function
+
+    Protected Shared Function AsSqlDateTime(ByVal value As Object) As SqlDateTime
+        If value Is DBNull.Value Then Return SqlDateTime.Null
+        Return New SqlDateTime(CDate(value))
+    End Function
+
+    Protected Shared Function AsSqlDouble(ByVal value As Object) As SqlDouble
+        If value Is DBNull.Value Then Return SqlDouble.Null
+        Return New SqlDouble(CDbl(value))
+    End Function
+
     Public WriteOnly Property cpMainConnectionProvider() As clsConnectionProvider
         Set(ByVal Value As clsConnectionProvider)
             m_cpMainConnectionProvider = Value

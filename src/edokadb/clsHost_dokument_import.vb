@@ -191,6 +191,130 @@ Public Class clsHost_dokument_import
         End Try
     End Function
 
+    ''' <summary>
+    ''' Reads the row of sDokumentid and, when one came back, loads its columns into the fields.
+    ''' </summary>
+    Public Overrides Function SelectOne() As DataTable
+        Dim cmdToExecute As SqlCommand = New SqlCommand
+        ' Name der Stored Procedure festlegen
+        cmdToExecute.CommandText = "dbo.[pr_host_dokument_import_SelectOne]"
+        cmdToExecute.CommandType = CommandType.StoredProcedure
+        Dim dtReturnTable As New DataTable("host_dokument_import")
+        Dim adpFillDataTable As New SqlDataAdapter(cmdToExecute)
+        cmdToExecute.Connection = Me.m_scoMainConnection
+
+        Try
+            cmdToExecute.Parameters.Add(New SqlParameter("@sdokumentid", SqlDbType.VarChar, 255, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sDokumentid))
+            cmdToExecute.Parameters.Add(New SqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, CType(10, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_iErrorCode))
+
+            ' Verbindung herstellen, falls notwendig
+            If m_bMainConnectionIsCreatedLocal Then
+                Me.m_scoMainConnection.Open()
+            ElseIf Me.m_cpMainConnectionProvider.bIsTransactionPending Then
+                cmdToExecute.Transaction = Me.m_cpMainConnectionProvider.stCurrentTransaction
+            End If
+
+            ' Datensatz abfragen
+            adpFillDataTable.Fill(dtReturnTable)
+
+            ' ErrorCode abfragen
+            Me.m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
+            If Not Me.m_iErrorCode.Equals(New SqlInt32(0)) Then
+                Throw New Exception("Stored Procedure 'pr_host_dokument_import_SelectOne' reported the ErrorCode: " & Me.m_iErrorCode.ToString)
+            End If
+
+            If dtReturnTable.Rows.Count > 0 Then
+                Dim drRow As DataRow = dtReturnTable.Rows(0)
+                Me.m_sPartnernr_inhaber = AsSqlString(drRow("partnernr_inhaber"))
+                Me.m_sPartnernr_zusteller = AsSqlString(drRow("partnernr_zusteller"))
+                Me.m_sPartnername_inhaber = AsSqlString(drRow("partnername_inhaber"))
+                Me.m_sPartnername_zusteller = AsSqlString(drRow("partnername_zusteller"))
+                Me.m_sReferenzzeile1 = AsSqlString(drRow("referenzzeile1"))
+                Me.m_sReferenzzeile2 = AsSqlString(drRow("referenzzeile2"))
+                Me.m_sValutadatum = AsSqlString(drRow("valutadatum"))
+                Me.m_sValutadatum1 = AsSqlString(drRow("valutadatum1"))
+                Me.m_sValorennr = AsSqlString(drRow("valorennr"))
+                Me.m_sIsinnr = AsSqlString(drRow("isinnr"))
+                Me.m_sDokumentid = AsSqlString(drRow("dokumentid"))
+                Me.m_sAnzahlseiten = AsSqlString(drRow("anzahlseiten"))
+                Me.m_sNachvollziehbarkeit = AsSqlString(drRow("nachvollziehbarkeit"))
+                Me.m_sArchivdatum = AsSqlString(drRow("archivdatum"))
+                Me.m_sVvextern1 = AsSqlString(drRow("vvextern1"))
+                Me.m_sVvextern2 = AsSqlString(drRow("vvextern2"))
+                Me.m_sEx = AsSqlString(drRow("ex"))
+                Me.m_sStandamdatum = AsSqlString(drRow("standamdatum"))
+                Me.m_sMailingProduct = AsSqlString(drRow("MailingProduct"))
+                Me.m_sLoadid = AsSqlString(drRow("loadid"))
+                Me.m_sDokumenttypnr = AsSqlString(drRow("dokumenttypnr"))
+                Me.m_sMailingProductBezeichnung = AsSqlString(drRow("MailingProductBezeichnung"))
+                Me.m_sBetreffzeile = AsSqlString(drRow("Betreffzeile"))
+                Me.m_sMetatype = AsSqlString(drRow("Metatype"))
+                Me.m_sOrdertype1 = AsSqlString(drRow("Ordertype"))
+                Me.m_sTransactnr = AsSqlString(drRow("Transactnr"))
+                Me.m_sManr = AsSqlString(drRow("Manr"))
+                Me.m_sXomaDocID = AsSqlString(drRow("XomaDocID"))
+                Me.m_daInserttimestamp = AsSqlDateTime(drRow("inserttimestamp"))
+            End If
+
+            Return dtReturnTable
+        Catch exp As Exception
+            Throw New Exception("clsHost_dokument_import::SelectOne::Error occured.", exp)
+        Finally
+            ' Verbindung schliessen, falls lokal erzeugt
+            If m_bMainConnectionIsCreatedLocal Then
+                Me.m_scoMainConnection.Close()
+            End If
+
+            cmdToExecute.Dispose()
+            adpFillDataTable.Dispose()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Deletes the row of sDokumentid. It returns True only when the procedure reports error
+    ''' code 0; every other outcome throws.
+    ''' </summary>
+    Public Overrides Function Delete() As Boolean
+        Dim cmdDelete As SqlCommand = New SqlCommand
+
+        ' Parameter und Prozedurname setzen
+        cmdDelete.CommandText = "dbo.[pr_host_dokument_import_Delete]"
+        cmdDelete.CommandType = CommandType.StoredProcedure
+        cmdDelete.Connection = Me.m_scoMainConnection
+
+        Try
+            cmdDelete.Parameters.Add(New SqlParameter("@sdokumentid", SqlDbType.VarChar, 255, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sDokumentid))
+            cmdDelete.Parameters.Add(New SqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, CType(10, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_iErrorCode))
+
+            ' Verbindung herstellen, falls notwendig
+            If m_bMainConnectionIsCreatedLocal Then
+                Me.m_scoMainConnection.Open()
+            ElseIf Me.m_cpMainConnectionProvider.bIsTransactionPending Then
+                cmdDelete.Transaction = Me.m_cpMainConnectionProvider.stCurrentTransaction
+            End If
+
+            ' Datensatz löschen
+            cmdDelete.ExecuteNonQuery()
+
+            ' ErrorCode abfragen
+            Me.m_iErrorCode = CType(cmdDelete.Parameters("@iErrorCode").Value, SqlInt32)
+            If Not Me.m_iErrorCode.Equals(New SqlInt32(0)) Then
+                Throw New Exception("Stored Procedure 'pr_host_dokument_import_Delete' reported the ErrorCode: " & Me.m_iErrorCode.ToString)
+            End If
+
+            Return True
+        Catch exp As Exception
+            Throw New Exception("clsHost_dokument_import::Delete::Error occured.", exp)
+        Finally
+            ' Verbindung schliessen, falls lokal erzeugt
+            If m_bMainConnectionIsCreatedLocal Then
+                Me.m_scoMainConnection.Close()
+            End If
+
+            cmdDelete.Dispose()
+        End Try
+    End Function
+
     ' ########################################################
     ' Properties
     ' ########################################################

@@ -190,6 +190,155 @@ Public Class clsUvm_import
 
 #End Region
 
+#Region " Public Method SelectOne() "
+
+    ''' <summary>
+    ''' Reads the row of sNRDOC00 and, when one came back, loads its columns into the fields.
+    ''' </summary>
+    Public Overrides Function SelectOne() As DataTable
+
+        Dim scoComm As SqlCommand
+        Dim dtUvm_import As DataTable
+        Dim scaAdapter As SqlDataAdapter
+
+        ' Initialize SqlCommand for calling the stored procedure
+        scoComm = New SqlCommand
+        scoComm.CommandText = "dbo.[pr_uvm_import_SelectOne]"
+        scoComm.CommandType = CommandType.StoredProcedure
+
+        ' Initialize the DataTable for holding the selected data
+        dtUvm_import = New DataTable("uvm_import")
+
+        ' Initialize the Adapter for the selected data
+        scaAdapter = New SqlDataAdapter(scoComm)
+        scoComm.Connection = m_scoMainConnection
+
+        ' Catch all Errors thrown, create a new Exception describing this Problem, including the original Exception
+        Try
+
+            ' Specifying the Parameters of the SelectOne Stored Procedure
+            scoComm.Parameters.Add(New SqlParameter("@sNRDOC00", SqlDbType.VarChar, 50, ParameterDirection.Input, True, 0, 0, "", DataRowVersion.Proposed, m_sNRDOC00))
+            scoComm.Parameters.Add(New SqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, 10, 0, "", DataRowVersion.Proposed, m_iErrorCode))
+
+            ' Whether to open or not open the Connection (Transaction pending)
+            If m_bMainConnectionIsCreatedLocal = True Then
+                m_scoMainConnection.Open()
+            Else
+                If m_cpMainConnectionProvider.bIsTransactionPending = True Then
+                    scoComm.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
+                End If
+            End If
+
+            ' Execute the stored procedure
+            scaAdapter.Fill(dtUvm_import)
+
+            ' Get the output parameters from the stored procedure
+            Me.m_iErrorCode = CType(scoComm.Parameters("@iErrorCode").Value, SqlInt32)
+
+            ' Has the stored procedure been successfull ?
+            If (Me.m_iErrorCode.Equals(New SqlInt32(0)) = False) Then
+                Throw New Exception("Stored Procedure 'pr_uvm_import_SelectOne' reported the ErrorCode: " + Me.m_iErrorCode.ToString)
+            End If
+
+            If dtUvm_import.Rows.Count > 0 Then
+                Dim drRow As DataRow = dtUvm_import.Rows(0)
+                Me.m_sNRDOT00 = AsSqlString(drRow("NRDOT00"))
+                Me.m_sNRDOC00 = AsSqlString(drRow("NRDOC00"))
+                Me.m_sNRPAR00 = AsSqlString(drRow("NRPAR00"))
+                Me.m_sNRAUF00 = AsSqlString(drRow("NRAUF00"))
+                Me.m_sDMERS00 = AsSqlString(drRow("DMERS00"))
+                Me.m_sDMARC00 = AsSqlString(drRow("DMARC00"))
+                Me.m_daInserttimestamp = AsSqlDateTime(drRow("inserttimestamp"))
+            End If
+
+            Return dtUvm_import
+
+        Catch eError As Exception
+
+            Throw New Exception("clsUvm_import::SelectOne::Error occured.", eError)
+
+        Finally
+
+            ' Close the Connection
+            If m_bMainConnectionIsCreatedLocal = True Then
+                m_scoMainConnection.Close()
+            End If
+
+            ' Clean up
+            scoComm.Dispose()
+            scaAdapter.Dispose()
+
+        End Try
+
+    End Function
+
+#End Region
+
+#Region " Public method Delete() "
+
+    ''' <summary>
+    ''' Deletes the row of sNRDOC00. Every failure ends in an exception, so the only value this
+    ''' ever returns is True.
+    ''' </summary>
+    Public Overrides Function Delete() As Boolean
+
+        Dim scoComm As SqlCommand
+
+        ' Initialize SqlCommand for calling the stored procedure
+        scoComm = New SqlCommand
+        scoComm.CommandText = "dbo.[pr_uvm_import_Delete]"
+        scoComm.CommandType = CommandType.StoredProcedure
+        scoComm.Connection = m_scoMainConnection
+
+        ' Catch all Errors thrown, create a new Exception describing this Problem, including the original Exception
+        Try
+
+            ' Specifying the Parameters of the Delete Stored Procedure
+            scoComm.Parameters.Add(New SqlParameter("@sNRDOC00", SqlDbType.VarChar, 50, ParameterDirection.Input, True, 0, 0, "", DataRowVersion.Proposed, m_sNRDOC00))
+            scoComm.Parameters.Add(New SqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, 10, 0, "", DataRowVersion.Proposed, m_iErrorCode))
+
+            ' Whether to open or not open the Connection (Transaction pending)
+            If m_bMainConnectionIsCreatedLocal = True Then
+                m_scoMainConnection.Open()
+            Else
+                If m_cpMainConnectionProvider.bIsTransactionPending = True Then
+                    scoComm.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
+                End If
+            End If
+
+            ' Execute the stored procedure
+            scoComm.ExecuteNonQuery()
+
+            ' Get the output parameters from the stored procedure
+            Me.m_iErrorCode = CType(scoComm.Parameters("@iErrorCode").Value, SqlInt32)
+
+            ' Has the stored procedure been successfull ?
+            If (Me.m_iErrorCode.Equals(New SqlInt32(0)) = False) Then
+                Throw New Exception("Stored Procedure 'pr_uvm_import_Delete' reported the ErrorCode: " + Me.m_iErrorCode.ToString)
+            End If
+
+            Return True
+
+        Catch eError As Exception
+
+            Throw New Exception("clsUvm_import::Delete::Error occured.", eError)
+
+        Finally
+
+            ' Close the Connection
+            If m_bMainConnectionIsCreatedLocal = True Then
+                m_scoMainConnection.Close()
+            End If
+
+            ' Clean up
+            scoComm.Dispose()
+
+        End Try
+
+    End Function
+
+#End Region
+
 #Region " Instance Methods & Properties "
 
     Sub New()

@@ -188,6 +188,125 @@ Public Class clsZVBelege_import
 		End Try
 	End Function
 
+	''' <summary>
+	''' Reads the voucher of sNRDOC00 into a table named "ZVBelege_import" and, when a row came
+	''' back, loads its columns into the fields.
+	''' </summary>
+	Public Overrides Function SelectOne() As DataTable
+		Dim stCmdToExecute As SqlCommand = New SqlCommand
+		stCmdToExecute.CommandText = "dbo.[pr_ZVBelege_import_SelectOne]"
+		stCmdToExecute.CommandType = CommandType.StoredProcedure
+
+		Dim dtReturnTable As DataTable = New DataTable("ZVBelege_import")
+		Dim sdaSqlDataAdapter As SqlDataAdapter = New SqlDataAdapter(stCmdToExecute)
+
+		stCmdToExecute.Connection = m_scoMainConnection
+
+		Try
+			stCmdToExecute.Parameters.Add(New sqlParameter("@sNRDOC00", SqlDbType.VarChar, 50, ParameterDirection.Input, True, Nothing, Nothing, "", DataRowVersion.Proposed, m_sNRDOC00))
+			stCmdToExecute.Parameters.Add(New sqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, 10, Nothing, "", DataRowVersion.Proposed, m_iErrorCode))
+
+			'Check if we need to open a connection.
+			If m_bMainConnectionIsCreatedLocal Then
+				m_scoMainConnection.Open()
+			Else
+				If m_cpMainConnectionProvider.bIsTransactionPending Then
+					stCmdToExecute.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
+				End If
+			End If
+
+			sdaSqlDataAdapter.Fill(dtReturnTable)
+
+			m_iErrorCode = CType(stCmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
+			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
+				Throw New Exception("Stored Procedure 'pr_ZVBelege_import_SelectOne' reported the ErrorCode: " & m_iErrorCode.ToString())
+			End If
+
+			If dtReturnTable.Rows.Count > 0 Then
+				Dim drRow As DataRow = dtReturnTable.Rows(0)
+				m_sNRDOT00 = AsSqlString(drRow("NRDOT00"))
+				m_sBEEAD00 = AsSqlString(drRow("BEEAD00"))
+				m_sCDVARC00 = AsSqlString(drRow("CDVARC00"))
+				m_sNRREF00 = AsSqlString(drRow("NRREF00"))
+				m_sCDZAH00 = AsSqlString(drRow("CDZAH00"))
+				m_sNRPCK00 = AsSqlString(drRow("NRPCK00"))
+				m_sNRBCL00 = AsSqlString(drRow("NRBCL00"))
+				m_sNEVVG01 = AsSqlString(drRow("NEVVG01"))
+				m_sNRDOC00 = AsSqlString(drRow("NRDOC00"))
+				m_sBESAD00 = AsSqlString(drRow("BESAD00"))
+				m_sDMVAL00 = AsSqlString(drRow("DMVAL00"))
+				m_sCDWAEAI = AsSqlString(drRow("CDWAEAI"))
+				m_sBTBET00 = AsSqlString(drRow("BTBET00"))
+				m_sNRPAR00 = AsSqlString(drRow("NRPAR00"))
+				m_sNEVVG02 = AsSqlString(drRow("NEVVG02"))
+				m_sNEVVG00 = AsSqlString(drRow("NEVVG00"))
+				m_sNRPOS00 = AsSqlString(drRow("NRPOS00"))
+				m_sNRAUF00 = AsSqlString(drRow("NRAUF00"))
+				m_sDMARC00 = AsSqlString(drRow("DMARC00"))
+				m_daInsertTimestamp = AsSqlDateTime(drRow("InsertTimestamp"))
+				m_daValdat = AsSqlDateTime(drRow("valdat"))
+				m_fBetrag = AsSqlDouble(drRow("betrag"))
+			End If
+
+			Return dtReturnTable
+
+		Catch stException As Exception
+			'Handle Exception
+			Throw (New Exception("clsZVBelege_import::SelectOne::Error occured.", stException))
+		Finally
+			If m_bMainConnectionIsCreatedLocal Then
+				m_scoMainConnection.Close()
+			End If
+
+			stCmdToExecute.Dispose()
+			sdaSqlDataAdapter.Dispose()
+		End Try
+	End Function
+
+	''' <summary>
+	''' Deletes the voucher of sNRDOC00. Returns True on success; every failure is thrown.
+	''' </summary>
+	Public Overrides Function Delete() As Boolean
+		Dim stCmdToExecute As SqlCommand = New SqlCommand
+		stCmdToExecute.CommandText = "dbo.[pr_ZVBelege_import_Delete]"
+		stCmdToExecute.CommandType = CommandType.StoredProcedure
+
+		stCmdToExecute.Connection = m_scoMainConnection
+
+		Try
+			stCmdToExecute.Parameters.Add(New sqlParameter("@sNRDOC00", SqlDbType.VarChar, 50, ParameterDirection.Input, True, Nothing, Nothing, "", DataRowVersion.Proposed, m_sNRDOC00))
+			stCmdToExecute.Parameters.Add(New sqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, 10, Nothing, "", DataRowVersion.Proposed, m_iErrorCode))
+
+			'Check if we need to open a connection.
+			If m_bMainConnectionIsCreatedLocal Then
+				m_scoMainConnection.Open()
+			Else
+				If m_cpMainConnectionProvider.bIsTransactionPending Then
+					stCmdToExecute.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
+				End If
+			End If
+
+			stCmdToExecute.ExecuteNonQuery()
+
+			m_iErrorCode = CType(stCmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
+			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
+				Throw New Exception("Stored Procedure 'pr_ZVBelege_import_Delete' reported the ErrorCode: " & m_iErrorCode.ToString())
+			End If
+
+			Return True
+
+		Catch stException As Exception
+			'Handle Exception
+			Throw (New Exception("clsZVBelege_import::Delete::Error occured.", stException))
+		Finally
+			If m_bMainConnectionIsCreatedLocal Then
+				m_scoMainConnection.Close()
+			End If
+
+			stCmdToExecute.Dispose()
+		End Try
+	End Function
+
 	Public Property sNRDOT00() As SqlString
 		Get
 			Return m_sNRDOT00

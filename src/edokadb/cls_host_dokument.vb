@@ -219,6 +219,71 @@ Public Class cls_host_dokument
     End Function
 
     ''' <summary>
+    ''' Selects the record of the composite primary key and loads its dates into the fields.
+    ''' </summary>
+    ''' <returns>DataTable</returns>
+    Public Overrides Function SelectOne() As DataTable
+
+        Dim cmdToExecute As SqlCommand = New SqlCommand()
+        cmdToExecute.CommandText = "dbo.[pr__host_dokument_SelectOne]"
+        cmdToExecute.CommandType = CommandType.StoredProcedure
+
+        Dim dtToReturn As DataTable = New DataTable("_host_dokument")
+        Dim sdaToFill As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)
+
+        cmdToExecute.Connection = m_scoMainConnection
+
+        Try
+
+            cmdToExecute.Parameters.Add(New SqlParameter("@spartnernr_inhaber", SqlDbType.VarChar, 255, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sPartnernr_inhaber))
+            cmdToExecute.Parameters.Add(New SqlParameter("@sdokumenttypnr", SqlDbType.VarChar, 255, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sDokumenttypnr))
+            cmdToExecute.Parameters.Add(New SqlParameter("@iErrorCode", SqlDbType.Int, 4, ParameterDirection.Output, True, CType(10, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_iErrorCode))
+
+            If Me.m_bMainConnectionIsCreatedLocal = True Then
+                m_scoMainConnection.Open()
+            Else
+                If Me.m_cpMainConnectionProvider.bIsTransactionPending Then
+                    cmdToExecute.Transaction = Me.m_cpMainConnectionProvider.stCurrentTransaction
+                End If
+            End If
+
+            sdaToFill.Fill(dtToReturn)
+
+            Me.m_iErrorCode = CType(cmdToExecute.Parameters.Item("@iErrorCode").Value, SqlInt32)
+
+            If (Not (m_iErrorCode.Equals(New SqlInt32(0)))) Then
+                Throw New System.Exception("Stored Procedure 'pr__host_dokument_SelectOne' reported the ErrorCode: " & m_iErrorCode.ToString())
+            End If
+
+            If dtToReturn.Rows.Count > 0 Then
+                m_sDatumvon = AsSqlString(dtToReturn.Rows(0)("datumvon"))
+                m_sDatumbis = AsSqlString(dtToReturn.Rows(0)("datumbis"))
+                m_sDatumvon1 = AsSqlString(dtToReturn.Rows(0)("datumvon1"))
+                m_sDatumbis1 = AsSqlString(dtToReturn.Rows(0)("datumbis1"))
+            End If
+
+            Return dtToReturn
+
+        Catch objException As System.Exception
+
+            ' some error occured. Bubble it to caller and encapsulate Exception object
+            Throw New System.Exception("cls_host_dokument::SelectOne::Error occured.", objException)
+
+        Finally
+
+            ' Close connection.
+            If Me.m_bMainConnectionIsCreatedLocal = True Then
+                m_scoMainConnection.Close()
+            End If
+
+            cmdToExecute.Dispose()
+            sdaToFill.Dispose()
+
+        End Try
+
+    End Function
+
+    ''' <summary>
     ''' Selects all records from table dbo__host_dokument.
     ''' </summary>
     ''' <returns>DataTable</returns>
