@@ -58,11 +58,7 @@ Public Class ProgramRun
                 End Try
             Next
         End If
-        Using program As Process = Launch("EDKB01.dll", {m_config}.Concat(args).ToArray())
-            Dim output As String = program.StandardOutput.ReadToEnd()
-            program.WaitForExit()
-            Return output
-        End Using
+        Return StartBare({m_config}.Concat(args).ToArray())
     End Function
 
     ''' <summary>

@@ -28,6 +28,14 @@ Public Class Table
             c.Type = type
         End If
     End Sub
+
+    ''' <summary>
+    ''' Writes a parameter's value into the row, under the column named after the parameter.
+    ''' </summary>
+    Public Sub SetValue(ByVal row As Dictionary(Of String, Object), ByVal p As Parameter)
+        EnsureColumn(ColumnName(p.Name), p.Type)
+        row(ColumnName(p.Name)) = p.Value
+    End Sub
 End Class
 
 Public Module Database
@@ -109,7 +117,8 @@ Public Module Database
             ElseIf name.Equals("edex_bl_hdmail", StringComparison.OrdinalIgnoreCase) Then
                 affected = Insert(GetTable("edex_bl_hdmail"), request, inputs)
             ElseIf Array.Exists(Operations, Function(o) o.Equals(operation, StringComparison.OrdinalIgnoreCase)) Then
-                Dim t As Table = GetTable(name.Substring(0, separator))
+                Dim tableName As String = name.Substring(0, separator)
+                Dim t As Table = GetTable(tableName)
                 Select Case operation.ToLowerInvariant()
                     Case "insert"
                         affected = Insert(t, request, inputs)
@@ -120,12 +129,11 @@ Public Module Database
                     Case "delete"
                         affected = t.Rows.RemoveAll(Function(r) Matches(r, inputs))
                     Case "update"
-                        Dim keyNames As String() = If(Keys.ContainsKey(name.Substring(0, separator)), Keys(name.Substring(0, separator)), {ColumnName(inputs(0).Name)})
+                        Dim keyNames As String() = If(Keys.ContainsKey(tableName), Keys(tableName), {ColumnName(inputs(0).Name)})
                         Dim keyInputs As List(Of Parameter) = inputs.FindAll(Function(p) keyNames.Contains(ColumnName(p.Name), StringComparer.OrdinalIgnoreCase))
                         For Each row As Dictionary(Of String, Object) In t.Rows.FindAll(Function(r) Matches(r, keyInputs))
                             For Each p As Parameter In inputs.Except(keyInputs)
-                                t.EnsureColumn(ColumnName(p.Name), p.Type)
-                                row(ColumnName(p.Name)) = p.Value
+                                t.SetValue(row, p)
                             Next
                             affected += 1
                         Next
@@ -163,14 +171,12 @@ Public Module Database
     Private Function Insert(ByVal t As Table, ByVal request As RpcRequest, ByVal inputs As List(Of Parameter)) As Integer
         Dim row As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         For Each p As Parameter In inputs
-            t.EnsureColumn(ColumnName(p.Name), p.Type)
-            row(ColumnName(p.Name)) = p.Value
+            t.SetValue(row, p)
         Next
         For Each p As Parameter In request.Parameters.FindAll(Function(o) o.IsOutput AndAlso Not o.Name.Equals("@iErrorCode", StringComparison.OrdinalIgnoreCase))
             t.NextNumber += 1
             p.Value = t.NextNumber
-            t.EnsureColumn(ColumnName(p.Name), p.Type)
-            row(ColumnName(p.Name)) = p.Value
+            t.SetValue(row, p)
         Next
         t.Rows.Add(row)
         Return 1
