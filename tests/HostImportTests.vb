@@ -25,7 +25,7 @@ Public Class HostImportTests
 
             Dim rows As DataRow() = run.SelectAll(New clsHost_dokument_import()).Rows.Cast(Of DataRow)().OrderBy(Function(r) r("dokumentid")).ToArray()
             Assert.Equal({"DOC1", "DOC2"}, rows.Select(Function(r) r("dokumentid").ToString()))
-            Assert.Equal({"123456", "CH0012345678", "20260110", "20260111"}, ProgramRun.Fields(rows(0), "valorennr", "isinnr", "valutadatum", "valutadatum1"))
+            Assert.Equal({"123456", "CH0012345678", "20260110", "20260111", "MP1"}, ProgramRun.Fields(rows(0), "valorennr", "isinnr", "valutadatum", "valutadatum1", "dokumenttypnr"))
             Assert.Equal({"7890", ""}, ProgramRun.Fields(rows(1), "valorennr", "isinnr"))
             Dim range As DataRow = run.SelectAll(New cls_host_dokument()).Rows.Cast(Of DataRow)().Single(Function(r) r("partnernr_inhaber").Equals("1001"))
             Assert.Equal({"MP1", "20260110", "20260301", "20260111", "20260302"}, ProgramRun.Fields(range, "dokumenttypnr", "datumvon", "datumbis", "datumvon1", "datumbis1"))

@@ -53,7 +53,7 @@ Public Class clsEDEX_BL_Hostdokument
     Public Overrides Function Insert() As Boolean
 
 		Dim scmInsertCommand As SqlCommand = New SqlCommand
-		scmInsertCommand.CommandText = "dbo.[sp_edex_bl_EDEX_BL_Hostdokument_Insert]"
+		scmInsertCommand.CommandText = "dbo.[pr_edex_bl_EDEX_BL_Hostdokument_Insert]"
 		scmInsertCommand.CommandType = CommandType.StoredProcedure
 		scmInsertCommand.Connection = m_scoMainConnection
 

@@ -60,7 +60,7 @@ Public Class clsHost_dokument_import
         Dim cmdInsert As SqlCommand = New SqlCommand
 
         ' Parameter und Prozedurname setzen
-        cmdInsert.CommandText = "dbo.[sp_host_dokument_import_Insert]"
+        cmdInsert.CommandText = "dbo.[pr_host_dokument_import_Insert]"
         cmdInsert.CommandType = CommandType.StoredProcedure
         cmdInsert.Connection = Me.m_scoMainConnection
 
@@ -87,7 +87,7 @@ Public Class clsHost_dokument_import
             cmdInsert.Parameters.Add(New SqlParameter("@sstandamdatum", SqlDbType.VarChar, 50, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sStandamdatum))
             cmdInsert.Parameters.Add(New SqlParameter("@sMailingProduct", SqlDbType.VarChar, 255, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sMailingProduct))
             cmdInsert.Parameters.Add(New SqlParameter("@sloadid", SqlDbType.VarChar, 255, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sLoadid))
-            cmdInsert.Parameters.Add(New SqlParameter("@sdokumenttypnr", SqlDbType.VarChar, 255, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, ""))
+            cmdInsert.Parameters.Add(New SqlParameter("@sdokumenttypnr", SqlDbType.VarChar, 255, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sDokumenttypnr))
             cmdInsert.Parameters.Add(New SqlParameter("@sMailingProductBezeichnung", SqlDbType.VarChar, 50, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sMailingProductBezeichnung))
             cmdInsert.Parameters.Add(New SqlParameter("@sBetreffzeile", SqlDbType.VarChar, 255, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.sBetreffzeile))
             cmdInsert.Parameters.Add(New SqlParameter("@sMetatype", SqlDbType.VarChar, 50, ParameterDirection.Input, True, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, Me.m_sMetatype))

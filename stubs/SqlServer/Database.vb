@@ -103,7 +103,8 @@ Public Module Database
     Public Function Execute(ByVal request As RpcRequest) As Byte()
         Dim name As String = request.ProcedureName.Replace("[", "").Replace("]", "")
         If name.StartsWith("dbo.", StringComparison.OrdinalIgnoreCase) Then name = name.Substring(4)
-        If name.StartsWith("pr_", StringComparison.OrdinalIgnoreCase) OrElse name.StartsWith("sp_", StringComparison.OrdinalIgnoreCase) Then name = name.Substring(3)
+        Dim generated As Boolean = name.StartsWith("pr_", StringComparison.OrdinalIgnoreCase)
+        If generated OrElse name.StartsWith("sp_", StringComparison.OrdinalIgnoreCase) Then name = name.Substring(3)
         Dim inputs As List(Of Parameter) = request.Parameters.FindAll(Function(p) Not p.IsOutput)
         Dim w As New TokenWriter()
         Dim affected As Integer = 0
@@ -116,7 +117,7 @@ Public Module Database
                 SetOutput(request, "@MANR", If(partner Is Nothing, 0, Value(partner, "manr")))
             ElseIf name.Equals("edex_bl_hdmail", StringComparison.OrdinalIgnoreCase) Then
                 affected = Insert(GetTable("edex_bl_hdmail"), request, inputs)
-            ElseIf Array.Exists(Operations, Function(o) o.Equals(operation, StringComparison.OrdinalIgnoreCase)) Then
+            ElseIf generated AndAlso Array.Exists(Operations, Function(o) o.Equals(operation, StringComparison.OrdinalIgnoreCase)) Then
                 Dim tableName As String = name.Substring(0, separator)
                 Dim t As Table = GetTable(tableName)
                 Select Case operation.ToLowerInvariant()
