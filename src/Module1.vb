@@ -351,6 +351,7 @@ Module Module1
                 TotalDokumenteHost = Val(s)
             Catch
                 m_Log.Log("EDKB01: ehler: Datei " & Params.Filepfad & "Hostindex.ok beinhaltet keine Anzahl der gelieferten HOST Dokumente", Common.Common.JournalEntryType.Error)
+                FileClose(1)
                 Return False
             End Try
             Try
@@ -358,6 +359,7 @@ Module Module1
                 TotalDokumenteZV = Val(s)
             Catch
                 m_Log.Log("EDKB01: ehler: Datei " & Params.Filepfad & "Hostindex.ok beinhaltet keine Anzahl der gelieferten ZV Dokumente", Common.Common.JournalEntryType.Error)
+                FileClose(1)
                 Return False
             End Try
             Try
@@ -365,6 +367,7 @@ Module Module1
                 TotalDokumenteUVM = Val(s)
             Catch
                 m_Log.Log("EDKB01: ehler: Datei " & Params.Filepfad & "Hostindex.ok beinhaltet keine Anzahl der gelieferten UVM Dokumente", Common.Common.JournalEntryType.Error)
+                FileClose(1)
                 Return False
             End Try
             Try
@@ -382,6 +385,7 @@ Module Module1
                 ' Verarbeiten, both hold the same value.
                 If Verarbeitungsart = 5 Then
                     m_Log.Log("EDKB01: ehler: Datei " & Params.Filepfad & "Hostindex.ok beinhaltet keine Anzahl der gelieferten AZV Dokumente", Common.Common.JournalEntryType.Error)
+                    FileClose(1)
                     Return False
                 Else
                     TotalDokumenteAZV = 0
@@ -393,6 +397,7 @@ Module Module1
             Catch
             End Try
         Catch
+            FileClose(1)
             Return False
         End Try
         Return True
@@ -603,6 +608,7 @@ Module Module1
             Return True
         Catch ex As Exception
             m_Log.Log("Verarbeitung abgebrochen. Fehler bei Import: " & Get_ApplName(verarbeitungsart) & " Originalfile: " & Str(FileSizeO) & " verarbeitet: " & Str(FileSizeD) & vbCrLf & ex.Message & ex.StackTrace, Common.Common.JournalEntryType.Error)
+            FileClose(1)
             Return False
         Finally
         End Try
@@ -727,6 +733,7 @@ Module Module1
             hostdata.sDokumenttypnr = hostdata.sMailingProduct
         Catch ex As Exception
             m_Log.Log(ex.Message, Common.Common.JournalEntryType.Error)
+            Return
         End Try
         ' Field 11 may carry a valor number followed by a 12-character ISIN. When the value
         ' has at least 12 characters and the last 12 start with a non-digit, they are split
@@ -1026,8 +1033,7 @@ Module Module1
                 Return 0
             End If
         Catch ex As Exception
-            MsgBox(ex.Message)
-            Return 0
+            Throw New System.Exception("EDKB01::check_Vi::" & oCommand.CommandText & "::Error occured." & ex.Message, ex)
         Finally
             oCommand.Dispose()
             dataAdapter.Dispose()

@@ -32,6 +32,20 @@ Public Class BlImportTests
     End Sub
 
     <Fact>
+    Public Sub FailedPartnerCheckFailsTheCount()
+        Using run As New ProgramRun()
+            IO.File.WriteAllText(IO.Path.Combine(run.Data, "edex_bl_vipartner.csv"), "nrpar00;manr" & vbLf & "1003;" & vbLf)
+            run.WriteFile("hostindex.ok", "0", "0", "0", "0", "1", "0")
+            run.WriteFile("BLindex.txt", BlLine("1003", "B1"))
+            Dim output As String = run.Start("BL")
+
+            Assert.Contains("BL-Import: EDKB01::check_Vi::dbo.sp_edex_bl_check_vipartner", output)
+            Assert.Contains("BL-Dateiimport fehlerhaft beendet", output)
+            Assert.True(IO.File.Exists(run.Files & "BLindex.txt"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HolderThatIsNoNumberFailsTheCount()
         Using run As New ProgramRun()
             run.WriteFile("hostindex.ok", "0", "0", "0", "0", "1", "0")

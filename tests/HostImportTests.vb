@@ -46,6 +46,18 @@ Public Class HostImportTests
     End Sub
 
     <Fact>
+    Public Sub LineWithUnreadableDateIsNotInserted()
+        Using run As New ProgramRun()
+            run.WriteFile("hostindex.ok", "0", "2", "0", "0", "0", "0")
+            run.WriteFile("Hostindex.txt", HostLine("1001", "2026-01-10", "2026-01-11", "7890", "DOC1"), HostLine("2002", "31.12.2026", "2026-02-02", "555", "DOC2"))
+            Assert.Contains("HOST'-Dateiimport fehlerhaft beendet", run.Start("HOST"))
+
+            Assert.Equal("DOC1", Assert.Single(run.SelectAll(New clsHost_dokument_import()).Rows.Cast(Of DataRow)())("dokumentid").ToString())
+            Assert.False(run.Renamed("_hostindex.txt"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CountMismatchDeletesAndRenamesNothing()
         Using run As New ProgramRun()
             Deliver(run, "0", 4)
