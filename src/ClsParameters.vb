@@ -278,11 +278,12 @@ Public Class ClsParameters
             Filepfad = ParamValue(oread.ReadLine())
             MailAdresseOK = ParamValue(oread.ReadLine())
             MailAdresseNOK = ParamValue(oread.ReadLine())
-            oread.Close()
 
             Return ""
         Catch ex As Exception
             Return ex.Message
+        Finally
+            If oread IsNot Nothing Then oread.Close()
         End Try
     End Function
 

@@ -26,11 +26,14 @@ Public Class clsLog
         clsjournal.sFehlerbeschreibung = New SqlTypes.SqlString("")
         clsjournal.cpMainConnectionProvider = conn_journale
         conn_journale.OpenConnection()
-        clsjournal.Insert()
+        Try
+            clsjournal.Insert()
+        Finally
+            conn_journale.CloseConnection(True)
+        End Try
         ' The new journal number is read after Insert, and every later entry is filed under it.
         ' Until Startlog has run, m_journalid is 0.
         m_journalid = clsjournal.iJournalnr.Value
-        conn_journale.CloseConnection(True)
 
     End Sub
 
@@ -45,8 +48,11 @@ Public Class clsLog
         ' insert fails.
         Console.WriteLine(Message)
         conn_journale.OpenConnection()
-        clsjournaleintrag.Insert()
-        conn_journale.CloseConnection(True)
+        Try
+            clsjournaleintrag.Insert()
+        Finally
+            conn_journale.CloseConnection(True)
+        End Try
 
     End Sub
 
@@ -57,8 +63,11 @@ Public Class clsLog
         clsapplikation.SelectOne()
         clsapplikation.daLastrun = New SqlTypes.SqlDateTime(Now)
         conn_journale.OpenConnection()
-        clsapplikation.Update()
-        conn_journale.CloseConnection(True)
+        Try
+            clsapplikation.Update()
+        Finally
+            conn_journale.CloseConnection(True)
+        End Try
 
     End Sub
 End Class

@@ -94,7 +94,7 @@ Namespace edokadb
                 ' Every error path throws, so this method never returns False.
                 Return True
             Catch ex As System.Exception
-                System.Console.WriteLine(m_sDokumentid.Value + " : " + ex.Message)
+                System.Console.WriteLine(m_sDokumentid.ToString() + " : " + ex.Message)
                 ' The exception thrown for a non-zero code above is caught here too and wrapped
                 ' once more, so the procedure's code ends up in the InnerException message.
                 Throw New System.Exception("clsHost_dokument::Insert::Error occured.", ex)
