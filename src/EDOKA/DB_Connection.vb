@@ -22,7 +22,6 @@ Public Class DB_Connection
 			
 			' Only the first line is read. For an empty file, the result is Nothing.
 			Globals.sConnectionString_edoka = Globals.oread.ReadLine
-			Globals.sConnectionString_edoka = Globals.sConnectionString_edoka
 
 			Console.WriteLine("EDOKA_HOST Connected")
 
@@ -31,7 +30,6 @@ Public Class DB_Connection
 			Globals.oread = System.IO.File.OpenText(Globals.args(1) + "edokazvconn.cfg")
 
 			Globals.sConnectionString_ZV = Globals.oread.ReadLine
-			Globals.sConnectionString_ZV = Globals.sConnectionString_ZV
 
 			Console.WriteLine("EDOKA_ZV Connected")
 
@@ -40,7 +38,6 @@ Public Class DB_Connection
 			Globals.oread = System.IO.File.OpenText(Globals.args(1) + "edokauvmconn.cfg")
 
 			Globals.sConnectionstring_UVM = Globals.oread.ReadLine
-			Globals.sConnectionstring_UVM = Globals.sConnectionstring_UVM
 
 			Console.WriteLine("EDOKA_UVM Connected")
 
@@ -49,7 +46,6 @@ Public Class DB_Connection
 			Globals.oread = System.IO.File.OpenText(Globals.args(1) + "edokablconn.cfg")
 
 			Globals.sConnectionstring_BL = Globals.oread.ReadLine
-			Globals.sConnectionstring_BL = Globals.sConnectionstring_BL
 
 			Console.WriteLine("EDOKA-Banklagernd Connected")
 
@@ -58,7 +54,6 @@ Public Class DB_Connection
 			Globals.oread = System.IO.File.OpenText(Globals.args(1) + "journaleconn.cfg")
 			
 			Globals.sConnectionString_journale = Globals.oread.ReadLine
-			Globals.sConnectionString_journale = Globals.sConnectionString_journale
 
 			Console.WriteLine("EDOKA_Journale Connected")
 
