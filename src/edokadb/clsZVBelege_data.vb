@@ -37,38 +37,38 @@ Public Class clsZVBelege_data
 
 			' An unassigned SqlString field is Null, so these three columns can still be sent as
 			' Null if their setters were never called. Their setters only reject an explicit Null.
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRDOT00", SqlDbType.VarChar, 50, ParameterDirection.Input, false, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRDOT00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sBEEAD00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sBEEAD00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sCDVARC00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sCDVARC00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRREF00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRREF00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sCDZAH00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sCDZAH00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRPCK00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRPCK00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRBCL00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRBCL00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNEVVG01", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNEVVG01) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRDOC00", SqlDbType.VarChar, 50, ParameterDirection.Input, false, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRDOC00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sBESAD00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sBESAD00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRDOT00", SqlDbType.VarChar, 50, ParameterDirection.Input, false, 0, 0, "", DataRowVersion.Proposed, m_sNRDOT00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sBEEAD00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sBEEAD00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sCDVARC00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sCDVARC00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRREF00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNRREF00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sCDZAH00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sCDZAH00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRPCK00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNRPCK00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRBCL00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNRBCL00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNEVVG01", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNEVVG01) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRDOC00", SqlDbType.VarChar, 50, ParameterDirection.Input, false, 0, 0, "", DataRowVersion.Proposed, m_sNRDOC00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sBESAD00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sBESAD00) )
 			' This date and the one in @sDMARC00 travel as text of up to 50 characters, unlike
 			' @davaldat. The parameter Size cuts longer strings to 50.
-			cmdInsert.Parameters.Add( new SqlParameter("@sDMVAL00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sDMVAL00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sCDWAEAI", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sCDWAEAI) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sBTBET00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sBTBET00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRPAR00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRPAR00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNEVVG02", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNEVVG02) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNEVVG00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNEVVG00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRPOS00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRPOS00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sNRAUF00", SqlDbType.VarChar, 50, ParameterDirection.Input, false, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sNRAUF00) )
-			cmdInsert.Parameters.Add( new SqlParameter("@sDMARC00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, CType(0, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_sDMARC00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sDMVAL00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sDMVAL00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sCDWAEAI", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sCDWAEAI) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sBTBET00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sBTBET00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRPAR00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNRPAR00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNEVVG02", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNEVVG02) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNEVVG00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNEVVG00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRPOS00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sNRPOS00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sNRAUF00", SqlDbType.VarChar, 50, ParameterDirection.Input, false, 0, 0, "", DataRowVersion.Proposed, m_sNRAUF00) )
+			cmdInsert.Parameters.Add( new SqlParameter("@sDMARC00", SqlDbType.VarChar, 50, ParameterDirection.Input, true, 0, 0, "", DataRowVersion.Proposed, m_sDMARC00) )
 			' The procedure receives this timestamp from the caller and does not take it from the
 			' server clock on this side.
-			cmdInsert.Parameters.Add( new SqlParameter("@daInsertTimestamp", SqlDbType.DateTime, 8, ParameterDirection.Input, true, CType(23, Byte), CType(3, Byte), "", DataRowVersion.Proposed, m_daInsertTimestamp) )
-			cmdInsert.Parameters.Add( new SqlParameter("@davaldat", SqlDbType.DateTime, 8, ParameterDirection.Input, true, CType(23, Byte), CType(3, Byte), "", DataRowVersion.Proposed, m_daValdat) )
+			cmdInsert.Parameters.Add( new SqlParameter("@daInsertTimestamp", SqlDbType.DateTime, 8, ParameterDirection.Input, true, 23, 3, "", DataRowVersion.Proposed, m_daInsertTimestamp) )
+			cmdInsert.Parameters.Add( new SqlParameter("@davaldat", SqlDbType.DateTime, 8, ParameterDirection.Input, true, 23, 3, "", DataRowVersion.Proposed, m_daValdat) )
 			' Float maps to an 8-byte double, so the amount is stored as binary floating point,
 			' not as an exact decimal.
-			cmdInsert.Parameters.Add( new SqlParameter("@fbetrag", SqlDbType.Float, 8, ParameterDirection.Input, true, CType(38, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_fBetrag) )
+			cmdInsert.Parameters.Add( new SqlParameter("@fbetrag", SqlDbType.Float, 8, ParameterDirection.Input, true, 38, 0, "", DataRowVersion.Proposed, m_fBetrag) )
 
 			' Only the procedure sets this output. The current m_iErrorCode value goes in as the
 			' starting value and is overwritten at the read below.
-			cmdInsert.Parameters.Add( new SqlParameter("@iErrorCode",  SqlDbType.Int,  4, ParameterDirection.Output, True, CType(10, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_iErrorCode) )
+			cmdInsert.Parameters.Add( new SqlParameter("@iErrorCode",  SqlDbType.Int,  4, ParameterDirection.Output, True, 10, 0, "", DataRowVersion.Proposed, m_iErrorCode) )
 
 
 			' A connection created by this object is opened here and closed in Finally. A shared
@@ -124,7 +124,7 @@ Public Class clsZVBelege_data
 		cmdSelect.Connection = m_scoMainConnection
 		Try 
 
-			cmdSelect.Parameters.Add( new SqlParameter("@iErrorCode",  SqlDbType.Int,  4, ParameterDirection.Output, True, CType(10, Byte), CType(0, Byte), "", DataRowVersion.Proposed, m_iErrorCode) )
+			cmdSelect.Parameters.Add( new SqlParameter("@iErrorCode",  SqlDbType.Int,  4, ParameterDirection.Output, True, 10, 0, "", DataRowVersion.Proposed, m_iErrorCode) )
 
 
 			If ( m_bMainConnectionIsCreatedLocal ) Then
