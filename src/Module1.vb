@@ -63,7 +63,7 @@ Module Module1
             m_Log = New bms.Logging(3, Common.Common.JobType.Export)
             m_Log.Start()
         Catch ex As Exception
-            WirteLog("BMS-Connection / XML: " & ex.Message, ApplicationPath() & "Error.txt")
+            WriteLog("BMS-Connection / XML: " & ex.Message, ApplicationPath() & "Error.txt")
             Exit Sub
         End Try
         Try
@@ -1176,7 +1176,7 @@ Module Module1
     ''' Fallback log beside the executable, used when the BMS logging cannot start. Any error
     ''' while writing it is ignored.
     ''' </summary>
-    Private Sub WirteLog(ByVal stext As String, ByVal sPfad As String)
+    Private Sub WriteLog(ByVal stext As String, ByVal sPfad As String)
         Try
             Dim datei As New System.IO.FileStream(sPfad, System.IO.FileMode.Append)
             Dim dateiWrite As New System.IO.StreamWriter(datei)
