@@ -834,7 +834,7 @@ Module Module1
     ''' </summary>
     Private Sub insert_data_zv(ByVal s As String)
         Dim cc() As String = Split(s, Chr(123), , CompareMethod.Text)
-        Dim btbet00 As String
+        Dim nrpar00 As String
         Dim betrag As Double
 
         zvdata.sNRDOT00 = sstring(cc(1))
@@ -874,11 +874,11 @@ Module Module1
 
         ' Field 14 is stored as NRPAR00, left-padded with zeros to nine characters: "4711"
         ' becomes "000004711". Longer values are kept as they are.
-        btbet00 = sstring(cc(14))
-        While Len(btbet00) < 9
-            btbet00 = "0" & btbet00
+        nrpar00 = sstring(cc(14))
+        While Len(nrpar00) < 9
+            nrpar00 = "0" & nrpar00
         End While
-        zvdata.sNRPAR00 = btbet00
+        zvdata.sNRPAR00 = nrpar00
         zvdata.sNEVVG02 = sstring(cc(15))
         zvdata.sNEVVG00 = sstring(cc(16))
         zvdata.sNRPOS00 = sstring(cc(17))
