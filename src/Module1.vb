@@ -331,7 +331,7 @@ Module Module1
     ''' throws and turns text that is not a number into 0. A missing BL count is only a warning,
     ''' and a missing AZV count is an error only for AZV runs.
     ''' </summary>
-    Private Function Check_OK_File(ByVal verarbeitunsgart As Integer) As Boolean
+    Private Function Check_OK_File(ByVal verarbeitungsart As Integer) As Boolean
         If Not System.IO.File.Exists(Params.Filepfad & "hostindex.ok") Then
             m_Log.Log("EDKB01: ehler: Datei " & Params.Filepfad & "Hostindex.ok ist nicht vorhanden.", Common.Common.JournalEntryType.Error)
             Return False
@@ -381,8 +381,6 @@ Module Module1
                 s = LineInput(1)
                 TotalDokumenteAZV = Val(s)
             Catch
-                ' This reads the module-level Verarbeitungsart, not the parameter; called from
-                ' Verarbeiten, both hold the same value.
                 If Verarbeitungsart = 5 Then
                     m_Log.Log("EDKB01: ehler: Datei " & Params.Filepfad & "Hostindex.ok beinhaltet keine Anzahl der gelieferten AZV Dokumente", Common.Common.JournalEntryType.Error)
                     FileClose(1)
