@@ -113,14 +113,14 @@ Public Class clsHost_dokument_data
     Public Overrides Function SelectAll() As DataTable
 
         Dim stSelectCom As SqlClient.SqlCommand = New SqlClient.SqlCommand
-        Dim daResultTable As DataTable
+        Dim dtResultTable As DataTable
         Dim daAdapter As SqlDataAdapter
 
         stSelectCom.CommandText = "dbo.[pr_host_dokument_data_SelectAll]"
         stSelectCom.CommandType = CommandType.StoredProcedure
 
         ' The table name gives the result a stable name for callers that look it up.
-        daResultTable = New DataTable("host_dokument_data")
+        dtResultTable = New DataTable("host_dokument_data")
 
         ' The adapter holds this same command object, so the connection and transaction set
         ' further down still apply to Fill.
@@ -144,7 +144,7 @@ Public Class clsHost_dokument_data
 
             ' Fill reads the result set to the end and closes the reader. Output parameters are
             ' filled only then, so the error code is read afterwards.
-            daAdapter.Fill(daResultTable)
+            daAdapter.Fill(dtResultTable)
 
             ' A non-zero code discards the filled table; the caller gets an exception instead of
             ' partial rows.
@@ -153,7 +153,7 @@ Public Class clsHost_dokument_data
                 Throw New Exception("Stored Procedure 'pr_host_dokument_data_SelectAll' " & "reported the ErrorCode: " & m_iErrorCode.ToString)
             End If
 
-            Return daResultTable
+            Return dtResultTable
         Catch exp As Exception
             Throw New Exception("clsHost_dokument_data::SelectAll::Error occured.", exp)
         Finally
