@@ -23,9 +23,9 @@ Public Class clsHost_dokument_import
 	''' NULL, even where the setter rejects an explicit Null.
 	''' </summary>
 	Private m_sArchivdatum As SqlString
-    Private m_sVvextern1 As SQlString
+    Private m_sVvextern1 As SqlString
     Private m_sAnzahlseiten As SqlString
-    Private m_sNachvollziehbarkeit As SQlString
+    Private m_sNachvollziehbarkeit As SqlString
     Private m_sVvextern2 As SqlString
     Private m_sDokumenttypnr As SqlString
     Private m_sLoadid As SqlString
