@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports EDKB01.edokadb
 
 ''' <summary>
-''' Job J4: BL import, with a mail for each document of a VI partner.
+''' BL import, with a mail for each document of a VI partner.
 ''' </summary>
 Public Class BlImportTests
     Private Shared Function BlLine(ByVal partner As String, ByVal dokumentid As String) As String

@@ -1,7 +1,7 @@
 Imports EDKB01.edokadb
 
 ''' <summary>
-''' Job J1: HOST import, and the checks it rests on.
+''' HOST import, and the checks it rests on.
 ''' </summary>
 Public Class HostImportTests
     Private Shared Function HostLine(ByVal partner As String, ByVal valuta As String, ByVal valuta1 As String, ByVal valor As String, ByVal dokumentid As String) As String

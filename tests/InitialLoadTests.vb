@@ -1,7 +1,7 @@
 Imports EDKB01.edokadb
 
 ''' <summary>
-''' Job J6: initial load of every file of a folder, for HOST, ZV and UVM.
+''' Initial load of every file of a folder, for HOST, ZV and UVM.
 ''' </summary>
 Public Class InitialLoadTests
     Private Shared Function LoadFolder(ByVal run As ProgramRun, ByVal ParamArray files As String()()) As String

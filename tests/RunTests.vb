@@ -1,7 +1,7 @@
 Imports EDKB01.edokadb
 
 ''' <summary>
-''' Jobs J7 and J8: the run journal of every run, and the wrong use of the command line.
+''' The run journal of every run, and the wrong use of the command line.
 ''' </summary>
 Public Class RunTests
     <Fact>

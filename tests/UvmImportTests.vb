@@ -1,7 +1,7 @@
 Imports EDKB01.edokadb
 
 ''' <summary>
-''' Job J3: UVM import into uvm_import.
+''' UVM import into uvm_import.
 ''' </summary>
 Public Class UvmImportTests
     Public Shared Function UvmLine(ByVal nrdoc00 As String) As String

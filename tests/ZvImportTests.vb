@@ -1,7 +1,7 @@
 Imports EDKB01.edokadb
 
 ''' <summary>
-''' Jobs J2 and J5: ZV and AZV import into ZVBelege_import.
+''' ZV and AZV import into ZVBelege_import.
 ''' </summary>
 Public Class ZvImportTests
     Public Shared Function ZvLine(ByVal nrdoc00 As String, ByVal dmval00 As String, ByVal btbet00 As String, ByVal nrpar00 As String) As String
